@@ -126,6 +126,8 @@ Public Class Form1
     Sub New()
         ' This call is required by the designer.
         InitializeComponent()
+        ' Mono's NotifyIcon does not join the container it is given: without this the form's Dispose leaves it behind.
+        components.Add(NotifyIcon1)
 
         ' Add any initialization after the InitializeComponent() call.
         If My.Settings.UpgradeRequired Then
@@ -232,7 +234,7 @@ Public Class Form1
         objTimer.Start()
     End Sub
 
-    Private Sub NotifyIcon1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NotifyIcon1.Click
+    Private Sub NotifyIcon1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NotifyIcon1.MouseClick
         Dim evento As MouseEventArgs = CType(e, MouseEventArgs)
         If evento.Button <> Windows.Forms.MouseButtons.Left Then
             Exit Sub
