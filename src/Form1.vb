@@ -223,7 +223,7 @@ Public Class Form1
         Dim destino As Uri = Nothing
         If Uri.TryCreate(PaginaALanzar, UriKind.Absolute, destino) AndAlso
             (destino.Scheme = Uri.UriSchemeHttp OrElse destino.Scheme = Uri.UriSchemeHttps) Then
-            System.Diagnostics.Process.Start(destino.AbsoluteUri)
+            Abrir(destino.AbsoluteUri)
         Else
             log("Ignored page link: " & PaginaALanzar)
         End If
@@ -417,7 +417,16 @@ Public Class Form1
 
     Private Sub ViewLogToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewLogToolStripMenuItem.Click
         My.Application.Log.DefaultFileLogWriter.Flush()
-        System.Diagnostics.Process.Start(My.Application.Log.DefaultFileLogWriter.FullLogFileName)
+        Abrir(My.Application.Log.DefaultFileLogWriter.FullLogFileName)
+    End Sub
+
+    ' Opens a page or a file with the desktop's own program: under Mono, Process.Start of either opens nothing.
+    Private Shared Sub Abrir(ByVal destino As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & destino & """")
+        Else
+            System.Diagnostics.Process.Start(destino)
+        End If
     End Sub
 
     Private Sub ContextMenuStrip1_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening

@@ -81,7 +81,7 @@ Public Class UpdateManager
         Next
         Tasks.Clear()
         If relaunchApplication Then
-            Dim program As String = Reflection.Assembly.GetEntryAssembly().Location
+            Dim program As String = Path.GetFullPath(Environment.GetCommandLineArgs()(0))
             If Type.GetType("Mono.Runtime") Is Nothing Then
                 Process.Start(program)
             Else
