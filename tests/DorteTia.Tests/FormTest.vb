@@ -1,5 +1,5 @@
-' What every test starts from: the site's answers from the test's own HttpListener (reached as the program reaches
-' the site, through the default proxy), fresh settings, and Form1 made and driven as the program does.
+' Where each test starts: the site's answers from the test's own HttpListener, reached through the default proxy
+' as the program reaches the site; fresh settings; Form1 made and driven as the program does.
 Imports System.Reflection
 Imports System.Threading
 
@@ -11,8 +11,8 @@ Public MustInherit Class FormTest
     Protected Status As Integer = 200
     Protected Body As String = "<avisos />"
     Protected ReadOnly Files As New Dictionary(Of String, Byte())
-    Protected ReadOnly Opened As String = Path.Combine(Path.GetTempPath(), "dortetia-tests-bin")
     Private ReadOnly listener As New HttpListener()
+    Private ReadOnly fakes As String = Path.Combine(Path.GetTempPath(), "dortetia-tests-bin")
     Private ReadOnly logFile As String = DorteTia.My.MyProject.Application.Log.DefaultFileLogWriter.FullLogFileName
     Private ReadOnly logStart As Long = If(File.Exists(logFile), New FileInfo(logFile).Length, 0)
     Private ReadOnly oldContext As SynchronizationContext = SynchronizationContext.Current
@@ -20,21 +20,18 @@ Public MustInherit Class FormTest
     Protected Sub New()
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         With DorteTia.My.MySettings.Default
-            .UpgradeRequired = False : .User = "" : .Password = "" : .Frecuencia = 10
-            .WindowLocation = Point.Empty : .WindowState = FormWindowState.Normal
+            .UpgradeRequired = False : .Frecuencia = 10 : .WindowLocation = Point.Empty : .WindowState = FormWindowState.Normal
         End With
-
-        ' Programs that the form starts (the browser's xdg-open, mono for a restart) only write down their arguments.
-        Directory.CreateDirectory(Opened)
-        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(Opened) Then
-            Environment.SetEnvironmentVariable("PATH", Opened & ":" & Environment.GetEnvironmentVariable("PATH"))
+        ' The programs that the form starts (xdg-open, mono for a restart) only write down their arguments.
+        Directory.CreateDirectory(fakes)
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(fakes) Then
+            Environment.SetEnvironmentVariable("PATH", fakes & ":" & Environment.GetEnvironmentVariable("PATH"))
         End If
         For Each program As String In {"xdg-open", "mono"}
-            File.WriteAllText(Path.Combine(Opened, program), "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.args""" & vbLf)
-            Process.Start("/bin/chmod", "+x " & Path.Combine(Opened, program)).WaitForExit()
-            File.Delete(Path.Combine(Opened, program & ".args"))
+            File.WriteAllText(Path.Combine(fakes, program), "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.args""" & vbLf)
+            Process.Start("/bin/chmod", "+x " & Path.Combine(fakes, program)).WaitForExit()
+            File.Delete(Path.Combine(fakes, program & ".args"))
         Next
-
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
@@ -57,10 +54,7 @@ Public MustInherit Class FormTest
             Dim answer As Byte() = Nothing
             If context.Request.HttpMethod = "POST" Then
                 Using reader As New StreamReader(context.Request.InputStream)
-                    Dim fields As Specialized.NameValueCollection = Web.HttpUtility.ParseQueryString(reader.ReadToEnd())
-                    SyncLock Requests
-                        Requests.Add(fields)
-                    End SyncLock
+                    Requests.Add(Web.HttpUtility.ParseQueryString(reader.ReadToEnd()))
                 End Using
                 context.Response.StatusCode = Status
                 answer = Text.Encoding.UTF8.GetBytes(Body)
@@ -71,19 +65,6 @@ Public MustInherit Class FormTest
             context.Response.Close()
         Loop
     End Sub
-
-    Protected ReadOnly Property RequestCount As Integer
-        Get
-            SyncLock Requests
-                Return Requests.Count
-            End SyncLock
-        End Get
-    End Property
-
-    ' True once the site has had the given number of checks and the form has taken the last answer.
-    Protected Function Answered(ByVal count As Integer) As Boolean
-        Return Pump(Function() RequestCount = count AndAlso Not CBool(Member("Downloading")))
-    End Function
 
     ' Makes and shows Form1 as the program's start does, with the e-mail and password that the user saved.
     Protected Sub StartForm(Optional ByVal user As String = "", Optional ByVal password As String = "")
@@ -106,8 +87,17 @@ Public MustInherit Class FormTest
         Return condition()
     End Function
 
+    ' True once the site has had that many checks and the form has taken the last answer.
+    Protected Function Answered(ByVal count As Integer) As Boolean
+        Return Pump(Function() Requests.Count = count AndAlso Not CBool(Member("Downloading")))
+    End Function
+
     Protected Function Member(ByVal name As String) As Object
         Return GetType(DorteTia.Form1).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+    End Function
+
+    Protected Function Icons(ByVal index As Integer) As Icon
+        Return CType(Member("Icons"), Icon())(index)
     End Function
 
     Protected Sub Handler(ByVal name As String, ByVal e As EventArgs, Optional ByVal sender As Object = Nothing)
@@ -119,15 +109,9 @@ Public MustInherit Class FormTest
         GetType(NotifyIcon).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form.NotifyIcon1, {e})
     End Sub
 
-    Protected Function Icons(ByVal index As Integer) As Icon
-        Return CType(Member("Icons"), Icon())(index)
+    Protected Function StatusText() As String
+        Return Form.StatusStrip1.Items(0).Text
     End Function
-
-    Protected ReadOnly Property StatusText As String
-        Get
-            Return Form.StatusStrip1.Items(0).Text
-        End Get
-    End Property
 
     ' What the program wrote to its log file since the test began.
     Protected Function LogText() As String
@@ -137,9 +121,9 @@ Public MustInherit Class FormTest
         End Using
     End Function
 
-    ' The arguments that a program started by the form was given, one line a start.
+    ' The arguments that the form started a program with.
     Protected Function Started(ByVal program As String) As String
-        Dim args As String = Path.Combine(Opened, program & ".args")
+        Dim args As String = Path.Combine(fakes, program & ".args")
         Return If(File.Exists(args), File.ReadAllText(args), "")
     End Function
 

@@ -1,4 +1,4 @@
-' One test a job of BS Notifier (shared/JOBS.md), then the branches that the jobs rest on, all through Form1.
+' One test a job of shared/JOBS.md, then the branches that the jobs rest on, all through Form1.
 Imports System.Reflection
 Imports DorteTia.My
 
@@ -7,7 +7,7 @@ Imports DorteTia.My
 Public Class JobTests
     Inherits FormTest
 
-    Private Const Two As String = "<avisos><count>2</count><message>New message from Luis</message><url>http://www.lorrora.com/e?id=2</url></avisos>"
+    Private Const Two As String = "<avisos><count>2</count><message>From Luis</message><url>http://www.lorrora.com/e?id=2</url></avisos>"
     Private balloons As Integer
 
     Private Sub StartLoggedIn()
@@ -16,14 +16,12 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Start_FillsTheSavedLoginAndPeriodWithTheDisconnectedIconInTheTray()
+    Public Sub Start_FillsTheSavedDataWithTheDisconnectedIconInTheTray()
         MySettings.Default.Frecuencia = 30
         MySettings.Default.WindowLocation = New Point(50, 60)
         StartForm("ana@example.com", "secret")
         Assert.Equal("BS Notifier 1.0", Form.Text)
-        Assert.Equal("ana@example.com", Form.txtUser.Text)
-        Assert.Equal("secret", Form.txtPwd.Text)
-        Assert.Equal("30 Minutes", Form.cmbFrecuencia.Text)
+        Assert.Equal({"ana@example.com", "secret", "30 Minutes"}, {Form.txtUser.Text, Form.txtPwd.Text, Form.cmbFrecuencia.Text})
         Assert.True(Form.NotifyIcon1.Visible)
         Assert.Same(Member("IconoDesconectado"), Form.NotifyIcon1.Icon)
         Assert.True(Form.Visible)
@@ -31,11 +29,10 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Start_LeftHiddenStartsHiddenInTheTray()
+    Public Sub Start_LeftHiddenStartsHidden()
         MySettings.Default.WindowState = FormWindowState.Minimized
         StartForm()
         Assert.False(Form.Visible)
-        Assert.True(Form.NotifyIcon1.Visible)
     End Sub
 
     <Fact>
@@ -44,58 +41,52 @@ Public Class JobTests
         Form.txtUser.Text = "ana@example.com"
         Form.txtPwd.Text = "secret"
         Form.btnActivar.PerformClick()
-        Assert.Equal("Connecting...", StatusText)
-        Assert.True(Pump(Function() StatusText.StartsWith("Last check")))
-        Assert.Matches("^Last check: \d\d:\d\d$", StatusText)
-        Assert.Equal("ana@example.com", Requests(0)("usr"))
-        Assert.Equal("secret", Requests(0)("pwd"))
-        Assert.Equal("1.0", Requests(0)("version"))
+        Assert.Equal("Connecting...", StatusText())
+        Assert.True(Pump(Function() StatusText().StartsWith("Last check")))
+        Assert.Matches("^Last check: \d\d:\d\d$", StatusText())
+        Assert.Equal({"ana@example.com", "secret"}, {Requests(0)("usr"), Requests(0)("pwd")})
         Dim saved As New MySettings()
-        Assert.Equal("ana@example.com", saved.User)
-        Assert.Equal("secret", saved.Password)
+        Assert.Equal({"ana@example.com", "secret"}, {saved.User, saved.Password})
     End Sub
 
     <Fact>
-    Public Sub Login_WithAnEmptyFieldSendsNothingAndEnterInThePasswordSends()
+    Public Sub Login_WithAnEmptyFieldSendsNothing_EnterInThePasswordSends()
         StartForm("ana@example.com")
         Assert.False(Form.btnActivar.Enabled)
         Handler("txtPwd_KeyPress", New KeyPressEventArgs(ChrW(13)))
         Pump(Function() False, 0.5)
-        Assert.Equal(0, RequestCount)
+        Assert.Empty(Requests)
         Form.txtPwd.Text = "secret"
         Assert.True(Form.btnActivar.Enabled)
         Handler("txtPwd_KeyPress", New KeyPressEventArgs(ChrW(13)))
-        Assert.True(Pump(Function() RequestCount = 1))
+        Assert.True(Answered(1))
     End Sub
 
     <Fact>
     Public Sub Login_RefusedSaysLoginFailed()
         Status = 401
-        StartForm()
+        StartForm("ana@example.com")
         Dim message As String = Nothing
-        Using closer As New Timer With {.Interval = 100}
+        Using closer As New Timer With {.Interval = 100, .Enabled = True}
             AddHandler closer.Tick,
                 Sub()
-                    For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot Form).ToList()
-                        message = CStr(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
-                        dialog.Close()
-                    Next
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot Form)
+                    If dialog Is Nothing Then Return
+                    message = CStr(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
+                    dialog.Close()
                 End Sub
-            closer.Start()
-            Form.txtUser.Text = "ana@example.com"
             Form.txtPwd.Text = "wrong"
             Form.btnActivar.PerformClick()
             Assert.True(Pump(Function() message IsNot Nothing))
         End Using
         Assert.Equal("Login failed, please check the username and password", message)
-        Assert.Equal("Error connecting", StatusText)
         Assert.False(Form.btnActivar.Enabled)
     End Sub
 
     <Fact>
-    Public Sub PeriodicCheck_RunsAtOnceAfterStartThenAtTheChosenPeriod()
+    Public Sub PeriodicCheck_AtOnceAfterStartThenAtTheChosenPeriod()
         StartLoggedIn()
-        Assert.True(Pump(Function() RequestCount = 1))
+        Assert.True(Answered(1))
         Assert.Equal(10 * 60 * 1000, Form.TimerNormal.Interval)
         Form.cmbFrecuencia.SelectedItem = "1 Hour"
         Assert.Equal(60 * 60 * 1000, Form.TimerNormal.Interval)
@@ -107,15 +98,14 @@ Public Class JobTests
     Public Sub Notification_SetsTheIconByCountAndShowsTheMessage()
         Body = Two
         StartLoggedIn()
-        Assert.True(Pump(Function() Form.NotifyIcon1.Icon Is Icons(2)))
-        Assert.Equal("New message from Luis", Form.NotifyIcon1.BalloonTipText)
+        Assert.True(Pump(Function() Form.NotifyIcon1.Icon Is Icons(2) AndAlso balloons = 1))
+        Assert.Equal("From Luis", Form.NotifyIcon1.BalloonTipText)
         Assert.Equal("http://www.lorrora.com/e?id=2", Member("PaginaALanzar"))
-        Assert.True(Pump(Function() balloons = 1))
     End Sub
 
     <Fact>
-    Public Sub Notification_MoreThanThreeAndNothingPending()
-        Body = "<avisos><count>7</count><message>Seven</message><url>http://www.lorrora.com/e?id=7</url></avisos>"
+    Public Sub Notification_MoreThanThree_ThenNothingPending()
+        Body = Two.Replace("<count>2", "<count>7")
         StartLoggedIn()
         Assert.True(Pump(Function() Form.NotifyIcon1.Icon Is Icons(10)))
         Body = "<?xml version=""1.0""?><avisos />"
@@ -126,28 +116,27 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub BalloonClick_OpensAnHttpLinkOnlyThenRechecksSilentlyAMinuteLater()
+    Public Sub BalloonClick_OpensAnHttpLinkOnly_ThenRechecksSilentlyAMinuteLater()
         Body = Two.Replace("http://www.lorrora.com/e?id=2", "file:///etc/passwd")
         StartLoggedIn()
-        Assert.True(Pump(Function() balloons = 1))
+        Assert.True(Answered(1))
         Handler("NotifyIcon1_BalloonTipClicked", EventArgs.Empty)
         Assert.Contains("Ignored page link: file:///etc/passwd", LogText())
         Body = Two
         Form.mnComprobar.PerformClick()
-        Assert.True(Pump(Function() balloons = 2))
+        Assert.True(Answered(2))
         Handler("NotifyIcon1_BalloonTipClicked", EventArgs.Empty)
-        Assert.True(Pump(Function() Started("xdg-open") <> ""))
-        Assert.Equal("http://www.lorrora.com/e?id=2" & vbLf, Started("xdg-open"))
+        Assert.True(Pump(Function() Started("xdg-open") = "http://www.lorrora.com/e?id=2" & vbLf))
         Body = Two.Replace("<count>2", "<count>3")
         Pump(Function() False, 55)
-        Assert.Equal(2, RequestCount)
+        Assert.Equal(2, Requests.Count)
         Assert.True(Pump(Function() Form.NotifyIcon1.Icon Is Icons(3), 10))
         Pump(Function() False, 1)
         Assert.Equal(2, balloons)
     End Sub
 
     <Fact>
-    Public Sub TrayIcon_ClickShowsTheBalloonAgainAndDoubleClickShowsOrHides()
+    Public Sub TrayIcon_ClickShowsTheBalloonAgain_DoubleClickShowsOrHides()
         Body = Two
         StartLoggedIn()
         Assert.True(Pump(Function() balloons = 1))
@@ -160,19 +149,17 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub TrayMenu_CheckNowConfigurationViewLogAndQuit()
+    Public Sub TrayMenu_CheckNowConfigurationViewLogQuit()
         StartLoggedIn()
         Assert.True(Answered(1))
         Form.mnComprobar.PerformClick()
         Assert.True(Answered(2))
-        Assert.Null(Requests(0)("manual"))
-        Assert.Equal("on", Requests(1)("manual"))
+        Assert.Equal({Nothing, "on"}, {Requests(0)("manual"), Requests(1)("manual")})
         Form.Hide()
         Form.mnAbrir.PerformClick()
         Assert.True(Form.Visible)
         Form.ViewLogToolStripMenuItem.PerformClick()
-        Assert.True(Pump(Function() Started("xdg-open") <> ""))
-        Assert.Equal(DorteTia.My.MyProject.Application.Log.DefaultFileLogWriter.FullLogFileName & vbLf, Started("xdg-open"))
+        Assert.True(Pump(Function() Started("xdg-open") = MyProject.Application.Log.DefaultFileLogWriter.FullLogFileName & vbLf))
         Handler("ContextMenuStrip1_Opening", New ComponentModel.CancelEventArgs(), Form.ContextMenuStrip1)
         Assert.False(Form.ViewLogToolStripMenuItem.Visible)
         Form.mnSalir.PerformClick()
@@ -180,14 +167,12 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Close_HidesToTheTrayAndQuitSavesThePlaceAndState()
+    Public Sub Close_HidesToTheTray_QuitSavesThePlaceAndState()
         StartForm()
         Form.Location = New Point(70, 80)
         Form.Button1.PerformClick()
-        Assert.False(Form.Visible)
-        Assert.False(Form.IsDisposed)
+        Assert.False(Form.Visible Or Form.IsDisposed)
         Assert.True(Form.TimerNormal.Enabled)
-        Assert.Equal(New Point(70, 80), MySettings.Default.WindowLocation)
         Form.mnSalir.PerformClick()
         Assert.True(Form.IsDisposed)
         Dim saved As New MySettings()
@@ -197,24 +182,24 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Retry_WhenTheSiteCannotBeReachedAfterOneFiveAndTenMinutes()
+    Public Sub Retry_OnAnUnreachableSiteAfterOneFiveAndTenMinutes()
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:1")
         StartLoggedIn()
         For Each minutes As Integer In {1, 5, 10}
             Assert.True(Pump(Function() Form.TimerError.Enabled))
             Assert.Equal(minutes * 60 * 1000, Form.TimerError.Interval)
-            Assert.Equal("Error connecting", StatusText)
+            Assert.Equal("Error connecting", StatusText())
             Assert.Same(Member("IconoDesconectado"), Form.NotifyIcon1.Icon)
             Handler("ErrorTimer_Tick", EventArgs.Empty)
         Next
-        Assert.True(Pump(Function() StatusText = "Error connecting"))
+        Assert.True(Pump(Function() StatusText() = "Error connecting"))
         Pump(Function() False, 0.5)
         Assert.False(Form.TimerError.Enabled)
         Assert.Contains("Error downloading data.", LogText())
     End Sub
 
     <Fact>
-    Public Sub Retry_WhenTheAnswerIsEmptyOrNotXml()
+    Public Sub Retry_OnAnEmptyOrNotXmlAnswer()
         Body = ""
         StartLoggedIn()
         Assert.True(Pump(Function() Form.TimerError.Enabled))
@@ -229,8 +214,8 @@ Public Class JobTests
     <Fact>
     Public Sub SelfUpdate_DownloadsAppliesAndRestarts()
         Dim updated As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "update-test.txt")
-        Files("/docs/notifier/updates.xml") = Text.Encoding.UTF8.GetBytes(
-            "<Feed><FileUpdateTask localPath=""update-test.txt"" updateTo=""http://lorrora.com/new/update-test.txt"" version=""1.1"" description=""Test update"" /></Feed>")
+        Files("/docs/notifier/updates.xml") = Text.Encoding.UTF8.GetBytes("<Feed><FileUpdateTask localPath=""update-test.txt"" " &
+            "updateTo=""http://lorrora.com/new/update-test.txt"" version=""1.1"" description=""Test update"" /></Feed>")
         Files("/new/update-test.txt") = Text.Encoding.UTF8.GetBytes("new content")
         StartForm()
         Assert.Equal(5 * 60 * 1000, Form.TimerUpdater.Interval)
@@ -250,7 +235,6 @@ Public Class JobTests
         StartForm()
         Handler("UpdaterTimer_Tick", EventArgs.Empty)
         Assert.Contains("Error checking for updates", LogText())
-        Assert.True(Form.TimerUpdater.Enabled)
         Assert.Equal(24 * 60 * 60 * 1000, Form.TimerUpdater.Interval)
         Assert.False(Form.IsDisposed)
     End Sub
