@@ -128,7 +128,10 @@ Public MustInherit Class FormTest
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Form IsNot Nothing Then Form.Dispose()
+        If Form IsNot Nothing AndAlso Not Form.IsDisposed Then
+            Form.txtPwd.Text = "" ' so that a re-check timer left running sends nothing once the test is over
+            Form.Dispose()
+        End If
         listener.Close()
         SynchronizationContext.SetSynchronizationContext(oldContext)
     End Sub
