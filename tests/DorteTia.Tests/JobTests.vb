@@ -20,7 +20,7 @@ Public Class JobTests
         MySettings.Default.Frecuencia = 30
         MySettings.Default.WindowLocation = New Point(50, 60)
         StartForm("ana@example.com", "secret")
-        Assert.Equal("BS Notifier 1.0", Form.Text)
+        Assert.Equal("BS Notifier " & MyProject.Application.Info.Version.ToString(2), Form.Text) ' 1.0 when the program runs
         Assert.Equal({"ana@example.com", "secret", "30 Minutes"}, {Form.txtUser.Text, Form.txtPwd.Text, Form.cmbFrecuencia.Text})
         Assert.True(Form.NotifyIcon1.Visible)
         Assert.Same(Member("IconoDesconectado"), Form.NotifyIcon1.Icon)
