@@ -74,7 +74,7 @@ Public MustInherit Class FormTest
         Dim shown As Boolean = False
         AddHandler Form.Shown, Sub() shown = True
         Form.Show()
-        Assert.True(Pump(Function() shown))
+        Assert.True(Pump(Function() shown AndAlso Form.TimerNormal.Interval <> 50)) ' and the check at start has begun
     End Sub
 
     ' Runs the message loop until the condition holds, for at most the given seconds.

@@ -70,7 +70,7 @@ Public Class JobTests
         Using closer As New Timer With {.Interval = 100, .Enabled = True}
             AddHandler closer.Tick,
                 Sub()
-                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
                     If dialog Is Nothing Then Return
                     message = CStr(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
                     dialog.Close()
