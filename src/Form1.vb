@@ -150,7 +150,7 @@ Public Class Form1
         Next
         cmbFrecuencia.Text = sFrecuencia
 
-        txtPwd.Text = My.Settings.Password
+        txtPwd.Text = LeerPassword(My.Settings.Password)
 
         EstablecerEstado("Add your login data and click ""Activate""")
         AjustarBotonActivar()
@@ -270,8 +270,17 @@ Public Class Form1
 
     Private Sub txtPwd_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPwd.TextChanged
         AjustarBotonActivar()
-        My.Settings.Password = txtPwd.Text
+        My.Settings.Password = Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(txtPwd.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
     End Sub
+
+    ' The password is saved protected for this user; one saved before that is read as it stands.
+    Private Shared Function LeerPassword(ByVal guardada As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(guardada), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return guardada
+        End Try
+    End Function
 
     Private Sub AjustarBotonActivar()
         If String.IsNullOrEmpty(txtUser.Text) OrElse String.IsNullOrEmpty(txtPwd.Text) Then

@@ -46,7 +46,11 @@ Public Class JobTests
         Assert.Matches("^Last check: \d\d:\d\d$", StatusText())
         Assert.Equal({"ana@example.com", "secret"}, {Requests(0)("usr"), Requests(0)("pwd")})
         Dim saved As New MySettings()
-        Assert.Equal({"ana@example.com", "secret"}, {saved.User, saved.Password})
+        Assert.Equal("ana@example.com", saved.User)
+        Assert.DoesNotContain("secret", saved.Password) ' saved protected, and read back at the next start
+        Using again As New DorteTia.Form1()
+            Assert.Equal("secret", again.txtPwd.Text)
+        End Using
     End Sub
 
     <Fact>
