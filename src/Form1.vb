@@ -395,6 +395,11 @@ Public Class Form1
     End Sub
 
     Private Sub OnPrepareUpdatesCompleted(ByVal ar As IAsyncResult)
+        ' The updater calls back on its own thread: the form and the tray icon are used on the form's thread only.
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New AsyncCallback(AddressOf OnPrepareUpdatesCompleted), ar)
+            Exit Sub
+        End If
         Try
             CType(ar, NAppUpdate.Framework.Common.UpdateProcessAsyncResult).EndInvoke()
         Catch ex As Exception

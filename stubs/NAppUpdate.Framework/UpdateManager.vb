@@ -42,10 +42,9 @@ Public Class UpdateManager
         Next
     End Sub
 
-    ' Downloads every task's file on a worker thread, then calls back on the caller's synchronization context.
+    ' Downloads every task's file on a worker thread, then calls back on that thread.
     Public Function BeginPrepareUpdates(ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
         Dim result As New Common.UpdateProcessAsyncResult(state)
-        Dim context As SynchronizationContext = SynchronizationContext.Current
         Dim worker As New Thread(
             Sub()
                 Try
@@ -60,8 +59,7 @@ Public Class UpdateManager
                     result.Failure = ex
                 End Try
                 result.Complete()
-                If callback Is Nothing Then Return
-                If context Is Nothing Then callback(result) Else context.Post(Sub(r) callback(CType(r, IAsyncResult)), result)
+                If callback IsNot Nothing Then callback(result)
             End Sub)
         worker.IsBackground = True
         worker.Start()

@@ -223,9 +223,12 @@ Public Class JobTests
         Files("/new/update-test.txt") = Text.Encoding.UTF8.GetBytes("new content")
         StartForm()
         Assert.Equal(5 * 60 * 1000, Form.TimerUpdater.Interval)
+        Dim closedOn As Integer = 0
+        AddHandler Form.FormClosed, Sub() closedOn = Threading.Thread.CurrentThread.ManagedThreadId
         Try
             Handler("UpdaterTimer_Tick", EventArgs.Empty)
             Assert.True(Pump(Function() Form.IsDisposed))
+            Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, closedOn) ' on the form's own thread
             Assert.Equal("new content", File.ReadAllText(updated))
         Finally
             File.Delete(updated)
