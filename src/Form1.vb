@@ -92,6 +92,7 @@ Public Class Form1
             PrepararReintentoPorError()
             Exit Sub
         End Try
+        TimerError.Tag = 0
 
         Dim padre As XmlNode = doc.LastChild
         If Not padre.HasChildNodes Then
@@ -405,6 +406,7 @@ Public Class Form1
         Catch ex As Exception
             logExcepcion(ex, "Error preparing updates")
             MessageBox.Show(String.Format("Updates preparation failed. Check the feed and try again.{0}{1}", Environment.NewLine, ex))
+            TimerUpdater.Enabled = True
             Exit Sub
         End Try
 
