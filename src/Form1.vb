@@ -235,9 +235,8 @@ Public Class Form1
         objTimer.Start()
     End Sub
 
-    Private Sub NotifyIcon1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NotifyIcon1.MouseClick
-        Dim evento As MouseEventArgs = CType(e, MouseEventArgs)
-        If evento.Button <> Windows.Forms.MouseButtons.Left Then
+    Private Sub NotifyIcon1_MouseClick(ByVal sender As System.Object, ByVal e As MouseEventArgs) Handles NotifyIcon1.MouseClick
+        If e.Button <> Windows.Forms.MouseButtons.Left Then
             Exit Sub
         End If
         If PaginaALanzar <> "" Then
@@ -446,7 +445,6 @@ Public Class Form1
     End Sub
 
     Private Sub ContextMenuStrip1_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
-        Dim sender2 As ContextMenuStrip = CType(sender, System.Windows.Forms.ContextMenuStrip)
         If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
             ViewLogToolStripMenuItem.Visible = True
         Else
